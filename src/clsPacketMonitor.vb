@@ -1,5 +1,6 @@
 Imports System.Net
 Imports System.Net.Sockets
+Imports System.Reflection
 Imports System.Threading
 
 ''' <summary>
@@ -60,15 +61,36 @@ Public Class clsPacketMonitor
         End If
     End Sub
 
+    ''' <summary>
+    ''' Under Mono, Windows Forms wakes its X11 message loop through a TCP connection of its own
+    ''' over loopback, and every Invoke writes to it: handed on, its packets would cause more of
+    ''' them without end. Returns that connection's two ends, or none where there is no such
+    ''' connection.
+    ''' </summary>
+    Private Shared Function WakeConnection() As String()
+        Dim x11 As Type = GetType(Control).Assembly.GetType("System.Windows.Forms.XplatUIX11")
+        If x11 IsNot Nothing Then
+            Dim wake As Socket = DirectCast(x11.GetField("wake", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing), Socket)
+            If wake IsNot Nothing Then
+                Return New String() {wake.LocalEndPoint.ToString(), wake.RemoteEndPoint.ToString()}
+            End If
+        End If
+        Return New String() {}
+    End Function
+
     Private Sub Receive(ByVal obj As Object)
         Dim s As Socket = DirectCast(obj, Socket)
+        Dim wake As String() = WakeConnection()
         Dim buffer(65535) As Byte
         Try
             Do
                 Dim count As Integer = s.Receive(buffer)
                 Dim raw(count - 1) As Byte
                 Array.Copy(buffer, raw, count)
-                NewPacket(Me, New clsPacket(raw))
+                Dim p As New clsPacket(raw)
+                If Array.IndexOf(wake, p.Source) < 0 Then
+                    NewPacket(Me, p)
+                End If
             Loop
         Catch ex As SocketException
             ' Stop closed the socket.
