@@ -34,14 +34,11 @@ Public Class clsPacketMonitor
     ''' Linux) a TCP raw socket receives the TCP packets sent to the address, IP header included.
     ''' </summary>
     Public Sub Start()
-        Dim s As Socket
-        If Environment.OSVersion.Platform = PlatformID.Win32NT Then
-            s = New Socket(AddressFamily.InterNetwork, SocketType.Raw, ProtocolType.IP)
-            s.Bind(New IPEndPoint(m_IP, 0))
+        Dim windows As Boolean = Environment.OSVersion.Platform = PlatformID.Win32NT
+        Dim s As New Socket(AddressFamily.InterNetwork, SocketType.Raw, If(windows, ProtocolType.IP, ProtocolType.Tcp))
+        s.Bind(New IPEndPoint(m_IP, 0))
+        If windows Then
             s.IOControl(IOControlCode.ReceiveAll, BitConverter.GetBytes(1), Nothing)
-        Else
-            s = New Socket(AddressFamily.InterNetwork, SocketType.Raw, ProtocolType.Tcp)
-            s.Bind(New IPEndPoint(m_IP, 0))
         End If
         m_Socket = s
 
