@@ -82,12 +82,12 @@ Public Class frmMain
 #End Region
 
     Private Sub frmMain_Activated(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Activated
-        ' Change the color of the split constrol to highlight the active window
+        ' Change the color of the split control to highlight the active window
         splitMain.BackColor = System.Drawing.Color.FromKnownColor(System.Drawing.KnownColor.ControlDark)
     End Sub
 
     Private Sub frmMain_Deactivate(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Deactivate
-        ' Change the color of the split constrol to highlight the active window
+        ' Change the color of the split control to highlight the active window
         splitMain.BackColor = System.Drawing.Color.FromKnownColor(System.Drawing.KnownColor.InactiveBorder)
     End Sub
 
